@@ -1,0 +1,51 @@
+Imports System.IO
+Imports System.IO.Path
+''' <summary>
+''' Declarations for the kernel32 profile functions and the native property library, plus the
+''' settings-file reader.
+''' </summary>
+Module DefDeclare
+    Private Declare Function GetPrivateProfileInt Lib "kernel32.dll" Alias "GetPrivateProfileIntA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal nDefault As Integer, ByVal lpFileName As String) As Integer
+    Private Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+    Private Declare Function WritePrivateProfileString Lib "kernel32.dll" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+
+
+    ''' <summary>
+    ''' Parameters declared without a type are Object. Strings pass as ANSI, the default for
+    ''' Declare.
+    ''' </summary>
+    Public Declare Sub SetProperty Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty, ByVal strValue As String)
+    Public Declare Function GetProperty Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty) As String
+    ''' <summary>
+    ''' Returns the property value through the ByRef argument rather than as a result.
+    ''' </summary>
+    Public Declare Sub GetProperty3 Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty, ByRef retString As String)
+    Public Declare Function GetPropertyArray Lib "HitFileProperty.dll" (ByVal strFileName As String, ByRef strName, ByRef strVal) As Long
+    Public Declare Sub RemoveProperty Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty)
+
+
+    Public Function ReadKeyValueStr(ByVal sInstallPath As String, ByVal Section As String, ByVal sKey As String, Optional ByVal Default_Renamed As String = "") As String
+        Dim lenght As Integer
+        Dim a As String = ""
+        Dim File As String
+
+        ' An empty install path leaves just the file name, so it resolves against the current
+        ' directory.
+        File = System.IO.Path.Combine(sInstallPath, "ColumnHandler.txt")
+
+        If File <> "" Then
+            Dim temp As String
+            ' A 255-character buffer, so longer values come back truncated.
+            temp = Space(255)
+            ' Default_Renamed is returned when the section or key is missing, which is how callers
+            ' detect an undefined entry.
+            lenght = GetPrivateProfileString(Section, sKey, Default_Renamed, temp, Len(temp), File)
+            ' The API null-terminates the text inside the buffer, so keep only what precedes the
+            ' first Chr(0).
+            a = Left(temp, InStr(temp, Chr(0)) - 1)
+        End If
+        Return a
+    End Function
+
+
+End Module
