@@ -14,14 +14,14 @@ Module DefDeclare
     ''' Parameters declared without a type are Object. Strings pass as ANSI, the default for
     ''' Declare.
     ''' </summary>
-    Public Declare Sub SetProperty Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty, ByVal strValue As String)
-    Public Declare Function GetProperty Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty) As String
+    Public Declare Sub SetProperty Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty As Object, ByVal strValue As String)
+    Public Declare Function GetProperty Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty As Object) As String
     ''' <summary>
     ''' Returns the property value through the ByRef argument rather than as a result.
     ''' </summary>
-    Public Declare Sub GetProperty3 Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty, ByRef retString As String)
-    Public Declare Function GetPropertyArray Lib "HitFileProperty.dll" (ByVal strFileName As String, ByRef strName, ByRef strVal) As Long
-    Public Declare Sub RemoveProperty Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty)
+    Public Declare Sub GetProperty3 Lib "HitFileProperty.dll" (ByVal strFileName As String, <MarshalAs(UnmanagedType.Struct)> ByVal strProperty As Object, <MarshalAs(UnmanagedType.LPStr)> ByRef retString As String)
+    Public Declare Function GetPropertyArray Lib "HitFileProperty.dll" (ByVal strFileName As String, ByRef strName As Object, ByRef strVal As Object) As Long
+    Public Declare Sub RemoveProperty Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty As Object)
 
 
     Public Function ReadKeyValueStr(ByVal sInstallPath As String, ByVal Section As String, ByVal sKey As String, Optional ByVal Default_Renamed As String = "") As String
