@@ -23,10 +23,9 @@ Public Class Application
                 hstruetr = "Propertyname in der Datei ColumnHandler.txt nicht def."
             Else
                 hstruetr = ""
-                ' This is a case-insensitive substring test on the whole list. For example,
-                ' ".DOC;.XLS" matches ".xls". An empty extension also matches, because InStr finds
-                ' "" at position 1.
-                If InStr(extensions.ToUpper, extension.ToUpper) Then
+                ' A case-insensitive test for a whole item of the ";"-separated list. For example,
+                ' ".DOC;.XLS" matches ".xls", but neither ".DO" nor a file without extension.
+                If InStr(";" & extensions.ToUpper & ";", ";" & extension.ToUpper & ";") Then
                     FileProperty.GetProperty3(sFullname, PropertyName, retString)
                     hstruetr = retString
                 End If
@@ -47,6 +46,7 @@ Public Class Application
             ' If the key is absent, OpenSubKey returns Nothing. The resulting exception is caught
             ' below and gives "".
             If regKey.GetValue("InstallPath") Is Nothing Then
+                regKey.Close()
                 Return ""
             End If
             Dim restaegr As String = regKey.GetValue("InstallPath").ToString
