@@ -6,7 +6,7 @@ Public Class Application
     Dim sInstallPath As String = GetInstallPath()
 
     Public Function GetPropertyValue(ByVal sFullname As String) As String
-        Dim hstruetr As String
+        Dim columnText As String
         Dim extensions As String
         Dim extension As String = Path.GetExtension(sFullname)
         Dim PropertyName
@@ -16,22 +16,22 @@ Public Class Application
         extensions = ReadKeyValueStr(sInstallPath, "Data", "Extension", "-1")
         If extensions = "-1" Then
             ' Configuration errors are returned as the column text itself.
-            hstruetr = "Extension in der Datei ColumnHandler.txt nicht def."
+            columnText = "Extension in der Datei ColumnHandler.txt nicht def."
         Else
             PropertyName = ReadKeyValueStr(sInstallPath, "Data", "PropertyName", "-1")
             If PropertyName = "-1" Then
-                hstruetr = "Propertyname in der Datei ColumnHandler.txt nicht def."
+                columnText = "Propertyname in der Datei ColumnHandler.txt nicht def."
             Else
-                hstruetr = ""
+                columnText = ""
                 ' A case-insensitive test for a whole item of the ";"-separated list. For example,
                 ' ".DOC;.XLS" matches ".xls", but neither ".DO" nor a file without extension.
                 If InStr(";" & extensions.ToUpper & ";", ";" & extension.ToUpper & ";") Then
                     FileProperty.GetProperty3(sFullname, PropertyName, retString)
-                    hstruetr = retString
+                    columnText = retString
                 End If
             End If
         End If
-        Return hstruetr
+        Return columnText
     End Function
 
     Public Function GetTitle() As String
@@ -49,9 +49,9 @@ Public Class Application
                 regKey.Close()
                 Return ""
             End If
-            Dim restaegr As String = regKey.GetValue("InstallPath").ToString
+            Dim installPath As String = regKey.GetValue("InstallPath").ToString
             regKey.Close()
-            Return restaegr
+            Return installPath
         Catch ex As Exception
             Return ""
         End Try
