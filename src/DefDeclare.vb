@@ -24,9 +24,9 @@ Module DefDeclare
     Public Declare Sub RemoveProperty Lib "HitFileProperty.dll" (ByVal strFileName As String, ByVal strProperty As Object)
 
 
-    Public Function ReadKeyValueStr(ByVal sInstallPath As String, ByVal Section As String, ByVal sKey As String, Optional ByVal Default_Renamed As String = "") As String
+    Public Function ReadKeyValueStr(ByVal sInstallPath As String, ByVal Section As String, ByVal sKey As String, Optional ByVal sDefault As String = "") As String
         Dim lenght As Integer
-        Dim a As String = ""
+        Dim value As String = ""
         Dim File As String
 
         ' An empty install path leaves just the file name, so it resolves against the current
@@ -37,14 +37,14 @@ Module DefDeclare
             Dim temp As String
             ' A 255-character buffer, so longer values come back truncated.
             temp = Space(255)
-            ' Default_Renamed is returned when the section or key is missing, which is how callers
+            ' sDefault is returned when the section or key is missing, which is how callers
             ' detect an undefined entry.
-            lenght = GetPrivateProfileString(Section, sKey, Default_Renamed, temp, Len(temp), File)
+            lenght = GetPrivateProfileString(Section, sKey, sDefault, temp, Len(temp), File)
             ' The API null-terminates the text inside the buffer, so keep only what precedes the
             ' first Chr(0).
-            a = Left(temp, InStr(temp, Chr(0)) - 1)
+            value = Left(temp, InStr(temp, Chr(0)) - 1)
         End If
-        Return a
+        Return value
     End Function
 
 
