@@ -25,7 +25,6 @@ Module DefDeclare
 
 
     Public Function ReadKeyValueStr(ByVal sInstallPath As String, ByVal Section As String, ByVal sKey As String, Optional ByVal sDefault As String = "") As String
-        Dim lenght As Integer
         Dim value As String = ""
         Dim File As String
 
@@ -39,7 +38,7 @@ Module DefDeclare
             temp = Space(255)
             ' sDefault is returned when the section or key is missing, which is how callers
             ' detect an undefined entry.
-            lenght = GetPrivateProfileString(Section, sKey, sDefault, temp, Len(temp), File)
+            GetPrivateProfileString(Section, sKey, sDefault, temp, Len(temp), File)
             ' The API null-terminates the text inside the buffer, so keep only what precedes the
             ' first Chr(0).
             value = Left(temp, InStr(temp, Chr(0)) - 1)
